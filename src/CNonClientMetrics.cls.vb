@@ -1,5 +1,7 @@
 Imports System.Runtime.InteropServices
 
+Namespace Global.hgutils
+
 ''' <summary>
 ''' Caches the window-frame sizes Windows reports, so screenshot code can allow for captions, menus,
 ''' borders and scroll bars. All values stay 0 until SearchMetrics succeeds.
@@ -118,3 +120,5 @@ ERR_GetFormNCM:
 #End Region 'Methods
 
 End Class
+
+End Namespace

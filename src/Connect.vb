@@ -78,7 +78,7 @@ Public Class Connect
       '' Find the Tools command bar on the MenuBar command bar:
 
       Dim objCmndBars As CommandBars = _applicationObject.CommandBars
-      Dim objCmndBar As CommandBar = objCmndBars("MenuBar")
+      Dim objCmndBar As Microsoft.VisualStudio.CommandBars.CommandBar = objCmndBars("MenuBar")
       ' The lookup needs the menu caption in the IDE's language, which is why the localized name
       ' is resolved first.
       Dim objCmndBarCtrl As CommandBarControl = objCmndBar.Controls(strToolMenuName)
@@ -157,7 +157,7 @@ Public Class Connect
       '' Find the Tools command bar on the MenuBar command bar:
 
       Dim objCmndBars As CommandBars = _applicationObject.CommandBars
-      Dim objCmndBar As CommandBar = objCmndBars("MenuBar")
+      Dim objCmndBar As Microsoft.VisualStudio.CommandBars.CommandBar = objCmndBars("MenuBar")
       Dim objCmndBarCtrl As CommandBarControl = objCmndBar.Controls(strToolMenuName)
       Dim objCmndBarPopup As CommandBarPopup = objCmndBarCtrl
 

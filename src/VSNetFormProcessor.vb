@@ -552,7 +552,7 @@ IsCorrectTypeForAFormError:
     ''' </summary>
     Friend Sub myDoevents()
         Dim ret = Cursor.Current
-        Windows.Forms.Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
         Cursor.Current = ret
     End Sub
     ''' <summary>

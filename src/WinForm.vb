@@ -38,6 +38,31 @@ Friend Class WinForm
     Private mintTabIndex As Integer
     Private mIsNeedToReopen As Boolean
     Private mHandle As IntPtr 'Window Handle 
+
+    ''' <summary>
+    ''' Takes the designer window already open for the item, or opens one, and reads the form or
+    ''' user control at the root of the designer.
+    ''' </summary>
+    Friend Sub New(ByVal item As SupportedProjectItem, ByVal vstrPicFileNamePrefix As String)
+        mComponent = item
+        mProject = item.Project
+        mcmp = item.ProjectItem
+        mstrPicFileNamePrefix = vstrPicFileNamePrefix
+        mAllWPFControls = New List(Of String)
+        mwin = DesignerOpenedWindow(mcmp.Name & " [Design]", CType(mcmp.DTE, EnvDTE80.DTE2))
+        If mwin Is Nothing Then
+            LoadFormDesign()
+        Else
+            mfDesignWindowWasOpened = True
+        End If
+        If IsForm Then
+            Dim root As IComponent = CType(mwin.Object, IDesignerHost).RootComponent
+            mfrm = TryCast(root, Form)
+            mctl = TryCast(root, UserControl)
+            mpdc = TypeDescriptor.GetProperties(root)
+            mfIsForm = True
+        End If
+    End Sub
     Friend ReadOnly Property Description() As String
         Get
             Dim strDescription As String = String.Empty
@@ -206,7 +231,7 @@ Friend Class WinForm
                 Me.mwin.Activate()
                 ' The designer window is activated first; only then is its handle waited for and
                 ' the design pane looked up inside it.
-                mHandle = WpfWindow.WaitWpfDesigner(CType(mwin.DTE, Global.EnvDTE._DTE).MainWindow.HWnd, mcmp.Name)
+                mHandle = WpfWindow.WaitWpfDesigner(CType(mwin.DTE, Global.EnvDTE._DTE).MainWindow.HWnd.ToInt32, mcmp.Name)
                 mobjWPFDesigner = WpfWindow.GetWpfDesignPane(Me.Handle)
             Else
                 mwin = mcmp.Open(EnvDTE.Constants.vsViewKindDesigner)
@@ -461,7 +486,7 @@ Friend Class WinForm
     End Property
     Public ReadOnly Property AppHandle() As IntPtr
         Get
-            Dim hWin As IntPtr = New IntPtr(CType(Me.mwin.DTE, EnvDTE._DTE).MainWindow.HWnd)
+            Dim hWin As IntPtr = CType(Me.mwin.DTE, EnvDTE._DTE).MainWindow.HWnd
             Return hWin
         End Get
     End Property
@@ -470,14 +495,14 @@ Friend Class WinForm
         Try
             If mfrm IsNot Nothing Then
                 If mfrm.Handle = IntPtr.Zero Then ' for WPF Forms the Handle is always 0 !
-                    h = New IntPtr(Me.mwin.HWnd)
+                    h = Me.mwin.HWnd
                 Else
                     h = mfrm.Handle
                 End If
             ElseIf mctl IsNot Nothing Then
                 h = mctl.Handle
             ElseIf mobjWPFDesigner IsNot Nothing Then
-                h = WpfWindow.GetWpfDesignerWindow(CType(Me.mwin.DTE, Global.EnvDTE._DTE).MainWindow.HWnd, Me.Name)
+                h = WpfWindow.GetWpfDesignerWindow(CType(Me.mwin.DTE, Global.EnvDTE._DTE).MainWindow.HWnd.ToInt32, Me.Name)
             Else
                 h = IntPtr.Zero
             End If

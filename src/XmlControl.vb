@@ -10,8 +10,8 @@ Imports System.Xml
 ''' </summary>
 Public Class XmlControl
     Private Const mcstrModuleName As String = "XmlControl"
-    Private mcolControls As Collection
-    Private _labels As List(Of XmlControl)
+    Private mcolControls As New Collection
+    Private _labels As New List(Of XmlControl)
     Private _associatedLabel As XmlControl
     Private _searchOfAssociatedLabelIsExecuted As Boolean
     '--- True when the caption was taken from the associated label
