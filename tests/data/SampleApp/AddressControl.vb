@@ -1,0 +1,2 @@
+Public Class AddressControl
+End Class
