@@ -262,7 +262,7 @@ Public Class Processor
 				If Not File.Exists(helpHtm) Then
 					' Copied only when missing, so an existing help.htm in the root folder is
 					' never overwritten.
-					Dim source As String = IO.Path.Combine(IO.Path.Combine(HelpEditorPath(), "projectfolder"), "help.htm")
+					Dim source As String = IO.Path.Combine(IO.Path.Combine(Path.GetDirectoryName(HelpEditorPath()), "projectfolder"), "help.htm")
 					If File.Exists(source) Then
 						File.Copy(source, helpHtm)
 					End If
@@ -648,7 +648,7 @@ Public Class Processor
 		nsmgr.AddNamespace("msb", "http://schemas.microsoft.com/developer/msbuild/2003")
 
 		If kind = ProjectKind.pkCPP Then
-			Me.ParseCppProject(doc, nsmgr)
+			Me.ParseCppProject(project, doc, nsmgr)
 		Else
 			'Vb and C# projects. Try to found names of form files
 			Try
@@ -731,7 +731,17 @@ Public Class Processor
 		Return False
 	End Function
 
-	Private Sub ParseCppProject(ByVal xmlDocument As XmlDocument, ByVal nsmgr As XmlNamespaceManager)
+	''' <summary>
+	''' C++/CLI forms are the headers that the project file marks with FileType CppForm.
+	''' </summary>
+	Private Sub ParseCppProject(ByVal project As Project, ByVal xmlDocument As XmlDocument, ByVal nsmgr As XmlNamespaceManager)
+		For Each item As XmlNode In xmlDocument.SelectNodes("/msb:Project/msb:ItemGroup/msb:ClInclude[msb:FileType='CppForm']", nsmgr)
+			Dim prjItm As SupportedProjectItem = New SupportedProjectItem
+			prjItm.Kind = ComponentKind.kkWinComponent
+			prjItm.FileName = Path.Combine(Path.GetDirectoryName(project.FullName), item.Attributes("Include").Value)
+			prjItm.Project = project
+			mSupportedProjectItems.Add(prjItm)
+		Next
 	End Sub
 
 	Private Function AspNetVersion(ByRef rprj As EnvDTE.Project) As String

@@ -131,11 +131,12 @@ Friend Class ProjectStandIn
     ''' <summary>The active configuration's OutputPath, as the project file gives it.</summary>
     Public ReadOnly Property ConfigurationManager As ConfigurationManager
         Get
+            Dim properties As New PropertiesStandIn(GetType(Properties))
+            properties.Values("OutputPath") = Setting(_document.DocumentElement, "OutputPath")
             Dim configuration As New PropertiesStandIn(GetType(Configuration))
-            configuration.Values("OutputPath") = Setting(_document.DocumentElement, "OutputPath")
+            configuration.Values("Properties") = properties.Proxy()
             Dim manager As New PropertiesStandIn(GetType(ConfigurationManager))
             manager.Values("ActiveConfiguration") = configuration.Proxy()
-            configuration.Values("Properties") = configuration.Proxy()
             Return CType(manager.Proxy(), ConfigurationManager)
         End Get
     End Property

@@ -1,0 +1,35 @@
+''' <summary>
+''' Answers the modal message boxes that a test's call opens, as a user would, and keeps their texts.
+''' </summary>
+Friend Class Dialogs
+    Implements IDisposable
+
+    Private ReadOnly _timer As New Timer With {.Interval = 100}
+    Private ReadOnly _answer As Func(Of String, DialogResult)
+    Public ReadOnly Texts As New List(Of String)
+
+    ''' <summary>answer gives the button to press for a message; OK when it is Nothing.</summary>
+    Public Sub New(Optional ByVal answer As Func(Of String, DialogResult) = Nothing)
+        _answer = If(answer, Function(text) DialogResult.OK)
+        AddHandler _timer.Tick, AddressOf OnTick
+        _timer.Start()
+    End Sub
+
+    Private Sub OnTick(ByVal sender As Object, ByVal e As EventArgs)
+        For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            Dim field = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            If field Is Nothing OrElse Not form.Visible Then Continue For
+            Dim text As String = CStr(field.GetValue(form))
+            Texts.Add(text)
+            form.DialogResult = _answer(text)
+        Next
+    End Sub
+
+    Public Function Saw(ByVal part As String) As Boolean
+        Return Texts.Any(Function(t) t.Contains(part))
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _timer.Dispose()
+    End Sub
+End Class
