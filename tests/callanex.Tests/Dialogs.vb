@@ -17,11 +17,12 @@ Friend Class Dialogs
 
     Private Sub OnTick(ByVal sender As Object, ByVal e As EventArgs)
         For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            If Not form.Visible OrElse Not form.Modal Then Continue For
             Dim field = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
-            If field Is Nothing OrElse Not form.Visible Then Continue For
-            Dim text As String = CStr(field.GetValue(form))
+            ' Another dialog is noted by its type and cancelled.
+            Dim text As String = If(field Is Nothing, form.GetType().Name, CStr(field?.GetValue(form)))
             Texts.Add(text)
-            form.DialogResult = _answer(text)
+            form.DialogResult = If(field Is Nothing, DialogResult.Cancel, _answer(text))
         Next
     End Sub
 
