@@ -54,7 +54,7 @@ Namespace Global.hgaddin2
             Try
                 Process.Start(folder)
             Catch ex As Exception
-                callanex.Processor.ReportError(ex)
+                MessageBox.Show("The folder " & folder & " cannot be opened: " & ex.Message, callanex.AppSettings.AppProduct, MessageBoxButtons.OK, MessageBoxIcon.Information)
             End Try
         End Sub
 

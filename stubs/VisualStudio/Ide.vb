@@ -7,7 +7,7 @@ Public Class Ide
     Inherits StandIn
 
     Private ReadOnly _solution As SolutionStandIn
-    Private ReadOnly _commands As New CommandList(Me)
+    Private ReadOnly _commands As New CommandList()
     Private _menuBar As BarStandIn
     Friend ReadOnly OpenWindows As New List(Of DesignerWindow)
 
@@ -129,12 +129,10 @@ End Class
 Friend Class CommandList
     Inherits StandIn
 
-    Private ReadOnly _ide As Ide
     Private ReadOnly _names As New List(Of String)
 
-    Friend Sub New(ByVal ide As Ide)
+    Friend Sub New()
         MyBase.New(GetType(EnvDTE80.Commands2))
-        _ide = ide
     End Sub
 
     ''' <summary>Adds "&lt;ProgID&gt;.&lt;name&gt;"; a command of that name already there throws.</summary>

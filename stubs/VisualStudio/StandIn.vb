@@ -26,7 +26,7 @@ Public MustInherit Class StandIn
     End Function
 
     ''' <summary>The stand-in behind a proxy that this class made.</summary>
-    Public Shared Function FromProxy(ByVal proxy As Object) As StandIn
+    Friend Shared Function FromProxy(ByVal proxy As Object) As StandIn
         Return CType(DirectCast(RemotingServices.GetRealProxy(proxy), InterfaceProxy).Target, StandIn)
     End Function
 End Class
