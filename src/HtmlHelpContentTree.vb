@@ -44,13 +44,15 @@ Namespace Global.HtmlHelpContentTree
     Public Module Utils
 
         ''' <summary>
-        ''' An entry for the keyword pointing at htmlFile, relative to rootFolder. Nothing for an
-        ''' empty keyword, or when items already hold that keyword for that page and
-        ''' allowDuplicates is False.
+        ''' An entry for the keyword pointing at htmlFile, relative to rootFolder. The keyword may
+        ''' hold HTML references, as captions made for the XML descriptions do: the entry keeps the
+        ''' text that they stand for. Nothing for an empty keyword, or when items already hold that
+        ''' text for that page and allowDuplicates is False.
         ''' </summary>
         Public Function CreateIndexItem(ByVal keyword As String, ByVal htmlFile As String, ByVal rootFolder As String, _
                                         ByVal items As List(Of IndexItem), ByVal allowDuplicates As Boolean) As IndexItem
             If String.IsNullOrEmpty(keyword) Then Return Nothing
+            keyword = HtmlEntity.DeEntitize(keyword)
             Dim folder As New Uri(Path.GetFullPath(rootFolder).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar)
             Dim local As String = Uri.UnescapeDataString(folder.MakeRelativeUri(New Uri(Path.GetFullPath(htmlFile))).ToString())
             If Not allowDuplicates Then

@@ -275,7 +275,7 @@ Err_Parse:
 
             .WriteStartElement(mstrMenuControlType)
             .WriteAttributeString("Name", Name4Xml)
-            .WriteAttributeString("Caption", ProcessSpecialChars.ReplaceSpecialChars(mstrText).Replace("&", String.Empty))
+            .WriteAttributeString("Caption", ProcessSpecialChars.ReplaceSpecialChars(mstrText.Replace("&", String.Empty)))
             If String.IsNullOrEmpty(mstrBookmark) Then
                 ' Writing stores the fallback bookmark on the object, so a node read back later
                 ' keeps this value instead of one derived from its text.

@@ -92,6 +92,19 @@ Public Class UtilsTests
     End Sub
 
     <Fact>
+    Public Sub EscapedAndPlainCaptionsMakeOneIndexEntryOfText()
+        Dim hhk As String = TempFile("Help.hhk", "")
+        Dim page As String = Path.Combine(Path.GetDirectoryName(hhk), "Invoice.htm")
+        Dim items As New List(Of IndexItem)
+        items.Add(HtmlHelpContentTree.Utils.CreateIndexItem("K&#228;ufer &lt;Firma&gt;", page, Path.GetDirectoryName(hhk), items, False))
+        Assert.Null(HtmlHelpContentTree.Utils.CreateIndexItem("Käufer <Firma>", page, Path.GetDirectoryName(hhk), items, False))
+        HtmlHelpContentTree.Utils.WriteIndexFile(hhk, items, vbCrLf)
+
+        Assert.Contains("value=""Käufer &lt;Firma", IO.File.ReadAllText(hhk))
+        Assert.Equal("Käufer <Firma>", Assert.Single(HHKParser.ParseHHK(hhk, Nothing)).Keyword)
+    End Sub
+
+    <Fact>
     Public Sub FileNamesAreAscii()
         Assert.Equal("Strasse_OEuvre_Lodz", HelpGenUtils.NormalizeText(" Straße Œuvre Łódź! "))
     End Sub
@@ -123,6 +136,17 @@ Public Class UtilsTests
         Assert.Equal("lblCustomer", field.GetAttribute("Bookmark"))
         Assert.Equal("grpDelivery", CType(written.SelectSingleNode("//GroupBox"), XmlElement).GetAttribute("Bookmark"))
         Assert.Equal("images/Order.png", written.GetAttribute("PicFileName"))
+    End Sub
+
+    <Fact>
+    Public Sub MenuCaptionLosesItsMnemonicNotItsReferences()
+        Dim document As New XmlDocument
+        document.LoadXml("<Form Name=""InvoiceForm"" Text=""Invoice""><Menus><MenuStrip Name=""mnuMain"" Caption=""mnuMain""><ToolStripControls>" & _
+                         "<ToolStripMenuItem Name=""mnuPrint"" Caption=""&amp;Print…"" /></ToolStripControls></MenuStrip></Menus></Form>")
+        Dim folder As String = Path.GetDirectoryName(TempFile("Invoice.htm", ""))
+        Dim form As New XmlForm(document, Path.Combine(folder, "images", "Invoice.png"), Path.Combine(folder, "Invoice.htm"))
+        Dim item As XmlElement = CType(form.XmlDocument().SelectSingleNode("//ToolStripMenuItem"), XmlElement)
+        Assert.Equal("Print…", item.GetAttribute("Caption"))
     End Sub
 
 End Class
