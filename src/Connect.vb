@@ -268,6 +268,7 @@ Public Class Connect
 
         Dim regKey As RegistryKey = Registry.CurrentUser.OpenSubKey(WPFCURRENTUSERKEY, RegistryKeyPermissionCheck.ReadSubTree, System.Security.AccessControl.RegistryRights.ExecuteKey)
         Dim strTmp1 As String = CType(regKey.GetValue(MAXICS, "False"), String)
+        regKey.Close()
         Dim bVal2 As Boolean = False
         ' A missing value defaults to "False", and an unparseable one leaves bVal2 False.
         Boolean.TryParse(strTmp1, bVal2)

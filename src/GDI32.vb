@@ -44,7 +44,7 @@ Friend Module GDI32
 	Public Declare Function SelectObject Lib "GDI32.DLL" (ByVal hdc As IntPtr, ByVal hObject As IntPtr) As IntPtr
 	Public Declare Function BitBlt Lib "GDI32.DLL" (ByVal hDCDest As IntPtr, ByVal XDest As Integer, ByVal YDest As Integer, ByVal nWidth As Integer, ByVal nHeight As Integer, ByVal hDCSrc As IntPtr, ByVal xSrc As Integer, ByVal ySrc As Integer, ByVal dwRop As Integer) As Integer
 	Public Declare Function DeleteDC Lib "GDI32.DLL" (ByVal hdc As IntPtr) As Integer
-	Public Declare Function SelectPalette Lib "GDI32.DLL" (ByVal hdc As IntPtr, ByVal hPalette As IntPtr, ByVal bForceBackground As Integer) As Integer
+	Public Declare Function SelectPalette Lib "GDI32.DLL" (ByVal hdc As IntPtr, ByVal hPalette As IntPtr, ByVal bForceBackground As Integer) As IntPtr
 	Public Declare Function RealizePalette Lib "GDI32.DLL" (ByVal hdc As IntPtr) As Integer
 	
 	

@@ -13,9 +13,8 @@ Module oleacc
         ' pt is in screen coordinates. The result is the window handle, or IntPtr.Zero when either
         ' call fails or no positive handle comes back.
         Dim hWnd As IntPtr, iac As Accessibility.IAccessible = Nothing, o As Integer, ChildID As Object = Nothing
-        ' The IntPtr result carries an HRESULT. 0 is S_OK, and only then are iac and ChildID
-        ' filled.
-        o = AccessibleObjectFromPoint(pt, iac, ChildID).ToInt32
+        ' The result is an HRESULT. 0 is S_OK, and only then are iac and ChildID filled.
+        o = AccessibleObjectFromPoint(pt, iac, ChildID)
         If o = 0 Then
             o = WindowFromAccessibleObject(iac, hWnd)
             If o = 0 AndAlso hWnd.ToInt32 > 0 Then Return hWnd
@@ -35,7 +34,7 @@ Module oleacc
     ''' than a simple child element.
     ''' </summary>
     <System.Runtime.InteropServices.DllImport("oleacc.dll")>
-    Function AccessibleObjectFromPoint(ByVal pt As Point, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Interface)> ByRef accObj As Accessibility.IAccessible, ByRef ChildID As Object) As IntPtr
+    Function AccessibleObjectFromPoint(ByVal pt As Point, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.Interface)> ByRef accObj As Accessibility.IAccessible, ByRef ChildID As Object) As Integer
     End Function
 
     ''' <summary>

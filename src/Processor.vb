@@ -295,6 +295,12 @@ Public Class Processor
 		Dim sourceFrm As WinForm = New WinForm(item, "dlg")
 		sourceFrm.DesignerWindowActivate()
 		xmlDocument = CreateXMLDocumentForWinForm(sourceFrm)
+		' A form whose description fails was reported there; its designer is closed if this run
+		' opened it, and the form is left out.
+		If xmlDocument Is Nothing Then
+			sourceFrm.DesignerWindowDeactivate(EnvDTE.vsSaveChanges.vsSaveChangesYes, True)
+			Return
+		End If
 		Dim xmlForm As XmlForm = New XmlForm(xmlDocument, screenFilePath, htmlFilePath)
 		_xmlForms.Add(xmlForm)
 		' The document saved below is the one held by xmlForm, so any change made through
@@ -318,7 +324,7 @@ Public Class Processor
 			sourceFrm.DesignerWindow.Document.Save()
 			If sourceFrm.IsNeedToReopen Then
 				mReopenWindows.Add(sourceFrm.ProjectItem)
-				For Each w As EnvDTE.Window In sourceFrm.ProjectItem.Document.Windows
+				For Each w As EnvDTE.Window In sourceFrm.ProjectItem.Document.Windows.Cast(Of EnvDTE.Window).ToList()
 					w.Close(EnvDTE.vsSaveChanges.vsSaveChangesYes)
 				Next
 			Else
@@ -383,6 +389,7 @@ Public Class Processor
 				Directory.CreateDirectory(directoryName)
 			End If
 			FormScreenShot.Save(fileName, ImageFormat.Png)
+			FormScreenShot.Dispose()
 			For Each ctrl As XmlControl In xmlForm.Controls
 				TakeWinFormControlScreenshot(frmActual, xmlForm, ctrl)
 			Next
@@ -415,6 +422,7 @@ Public Class Processor
 					Directory.CreateDirectory(directoryName)
 				End If
 				WindowScreenShot.Save(fileName, ImageFormat.Png)
+				WindowScreenShot.Dispose()
 			End If
 		Catch ex As Exception
 			ReportError(ex)
@@ -453,6 +461,7 @@ Public Class Processor
 				End If
 				rCtl = Nothing
 				cnrScnht.Save(fileName, ImageFormat.Png)
+				cnrScnht.Dispose()
 				Application.DoEvents()
 			End If
 		Catch ex As Exception
@@ -495,7 +504,7 @@ Public Class Processor
 		For p As Integer = 3 To lparts.Length Step 2
 			found_ctrl = Nothing
 			Dim FoundControl As Boolean = False
-			For Each found_ctrl In frmActual.Controls
+			For Each found_ctrl In If(CollectionOfControls Is Nothing, frmActual.Controls, CollectionOfControls)
 				Dim ctrl_name As String = String.Empty
 				Try
 					ctrl_name = CType(found_ctrl.GetType.InvokeMember("Name", Reflection.BindingFlags.GetProperty, Nothing, found_ctrl, Nothing), String)
@@ -507,7 +516,7 @@ Public Class Processor
 				End If
 			Next
 			If Not FoundControl Then Return Nothing
-			If ((p * 2) < lparts.Length) Then
+			If ((p + 2) < lparts.Length) Then
 				Try
 					CollectionOfControls = found_ctrl.Controls
 				Catch ex As Exception
@@ -566,7 +575,7 @@ Public Class Processor
 				.WriteAttributeString("FormNamePrefix", winForm.FormNamePrefix)
 				.WriteAttributeString("ClientAreaOffset", winForm.ClientAreaOffsetX & ", " & winForm.ClientAreaOffsetY)
 				.WriteAttributeString("SourceProjectType", Me.ProjectType(winForm.Project))
-				.WriteAttributeString("OriginalClassName", Me.ProjectType(winForm.Project))
+				.WriteAttributeString("OriginalClassName", winForm.Name)
 				.WriteAttributeString("SourceProjectName", winForm.Project.Name)
 				.WriteAttributeString("SourceProjectFullName", winForm.Project.FullName)
 				.WriteAttributeString("HWND", winForm.Handle.ToInt32)

@@ -67,9 +67,7 @@ Public Class SpecialChars
         If StrComp(vstrCharCode, strChar2, CompareMethod.Binary) <> 0 Then
             ' Worked case: "&Agrave;" finds "&#192;" in set 1 and, ignoring case, "&#224;" in
             ' set 2. The name stored for "&#224;" is "&agrave;", which differs in exact case,
-            ' so "&#192;" is returned. "&agrave;" matches exactly and gets "&#224;". A
-            ' set-2-only name such as "&thetasym;" matches exactly and returns its code; in
-            ' any other case it gets the empty set 1 result.
+            ' so "&#192;" is returned. "&agrave;" matches exactly and gets "&#224;".
             Return strNum1
         Else
             'if comp correct, return the second num code (it should be more correct)
@@ -245,7 +243,7 @@ Public Class SpecialChars
         AddCol2("&#244;", "&ocirc;") '	ô	small o, circumflex accent
         AddCol2("&#245;", "&otilde;") '	õ	small o, tilde
         AddCol2("&#246;", "&ouml;") '	ö	small o, umlaut mark
-        AddCol2("&#247;", "&divide;") '	÷	division
+        AddCol1("&#247;", "&divide;") '	÷	division
         AddCol2("&#248;", "&oslash;") '	ø	small o, slash
         AddCol2("&#249;", "&ugrave;") '	ù	small u, grave accent
         AddCol2("&#250;", "&uacute;") '	ú	small u, acute accent
@@ -299,7 +297,7 @@ Public Class SpecialChars
         AddCol2("&#959;", "&omicron;") '	ο	greek small letter omicron
         AddCol2("&#960;", "&pi;") '	π	greek small letter pi
         AddCol2("&#961;", "&rho;") '	ρ	greek small letter rho
-        AddCol2("&#962;", "&sigmaf;") '	ς	greek small letter final sigma
+        AddCol1("&#962;", "&sigmaf;") '	ς	greek small letter final sigma
         AddCol2("&#963;", "&sigma;") '	σ	greek small letter sigma
         AddCol2("&#964;", "&tau;") '	τ	greek small letter tau
         AddCol2("&#965;", "&upsilon;") '	υ	greek small letter upsilon
@@ -307,7 +305,7 @@ Public Class SpecialChars
         AddCol2("&#967;", "&chi;") '	χ	greek small letter chi
         AddCol2("&#968;", "&psi;") '	ψ	greek small letter psi
         AddCol2("&#969;", "&omega;") '	ω	greek small letter omega
-        AddCol2("&#977;", "&thetasym;") '	ϑ	greek small letter theta symbol
+        AddCol1("&#977;", "&thetasym;") '	ϑ	greek small letter theta symbol
         AddCol1("&#978;", "&upsih;") '	ϒ	greek upsilon with hook symbol
         AddCol1("&#982;", "&piv;") '	ϖ	greek pi symbol
         AddCol1("&#8226;", "&bull;") '	•	bullet = black small circle
@@ -368,7 +366,7 @@ Public Class SpecialChars
         AddCol1("&#8839;", "&supe;") '	⊇	superset of or equal to
         AddCol1("&#8853;", "&oplus;") '	⊕	circled plus = direct sum
         AddCol1("&#8855;", "&otimes;") '	⊗	circled times = vector product
-        AddCol2("&#8869;", "&perp;") '	⊥	up tack = orthogonal to = perpendicular
+        AddCol1("&#8869;", "&perp;") '	⊥	up tack = orthogonal to = perpendicular
         AddCol1("&#8901;", "&sdot;") '	⋅	dot operator
         AddCol1("&#8968;", "&lceil;") '	⌈	left ceiling
         AddCol1("&#8969;", "&rceil;") '	⌉	right ceiling

@@ -556,8 +556,8 @@ IsCorrectTypeForAFormError:
         Cursor.Current = ret
     End Sub
     ''' <summary>
-    ''' For a WinFormControl this returns the wrapper's own type name, not the wrapped control's
-    ''' type.
+    ''' For a WinFormControl this returns the wrapped control's type name, through the wrapper's
+    ''' own GetType.
     ''' </summary>
     Friend Function ObjectTypeName(ByRef robj As Object) As String
 
@@ -615,7 +615,7 @@ IsCorrectTypeForAFormError:
 
             For Each ctl In rformActual.Controls
 
-                strType = ctl.GetType.ToString
+                strType = ctl.GetType.Name
 
                 If strType = "TabControl" Then
                     ctlTab = DirectCast(ctl, TabControl)
@@ -804,7 +804,7 @@ noOne:
                     Select Case HelpGenUtils.ClassName(rctl)
                         Case "TextBox", "ListBox", _
                             "CheckedListBox", "ComboBox", "ListView", "TreeView", _
-                            "DateTimePicker", "MonthCalendar", "DomainUpDown", "NumberUpDown", _
+                            "DateTimePicker", "MonthCalendar", "DomainUpDown", "NumericUpDown", _
                             "TrackBar", "ProgressBar", "RichTextBox", "CrystalReportViewer"
 
                             Return win.Text

@@ -47,13 +47,13 @@ Public Class WpfWindow
 
     ''' <summary>
     ''' Screen coordinates are rounded by CInt. An element without bounds reports infinite values,
-    ''' which CInt cannot convert. A Nothing pane gives an empty rectangle.
+    ''' which CInt cannot convert, so it gives an empty rectangle, as a Nothing pane does.
     ''' </summary>
     Public Shared Function GetWPFDesignPaneRectangle(designPane As AutomationElement) As Rectangle
         Dim r As New Rectangle(0, 0, 0, 0)
         If Not designPane Is Nothing Then
             Dim ebrR As System.Windows.Rect = designPane.Current.BoundingRectangle
-            r = New Rectangle(CInt(ebrR.Left), CInt(ebrR.Top), CInt(ebrR.Width), CInt(ebrR.Height))
+            If Not ebrR.IsEmpty Then r = New Rectangle(CInt(ebrR.Left), CInt(ebrR.Top), CInt(ebrR.Width), CInt(ebrR.Height))
         End If
         Return r
     End Function
@@ -61,6 +61,7 @@ Public Class WpfWindow
 
     Public Shared Function GetWpfDesignPane(designerHandle As IntPtr) As AutomationElement
         Dim ww As AutomationElement
+        If designerHandle = IntPtr.Zero Then Return Nothing
         ww = AutomationElement.FromHandle(designerHandle)
         Return GetElement(ww, "Window", "Window")
     End Function

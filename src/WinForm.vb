@@ -870,7 +870,7 @@ Friend Class WinForm
             helpNamespace = System.IO.Path.GetFileName(helpNamespace)
         Else
             If Not helpNamespace.EndsWith("/") Then helpNamespace &= "/"
-            helpNamespace &= htmlFile
+            helpNamespace &= System.IO.Path.GetFileName(htmlFile)
         End If
         attrHelpProvider.Value = helpNamespace
 

@@ -36,12 +36,12 @@ Friend Class WinFormProperty
     End Property
 
     ''' <summary>
-    ''' The getter returns the value's string form. A property whose value is Nothing makes ToString
-    ''' throw.
+    ''' The getter returns the value's string form, or Nothing for a property whose value is
+    ''' Nothing.
     ''' </summary>
     Public Property Value() As Object
         Get
-            Return mpd.GetValue(mobj).ToString
+            Return mpd.GetValue(mobj)?.ToString
         End Get
         Set(ByVal value As Object)
             mpd.SetValue(mobj, value)

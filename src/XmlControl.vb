@@ -543,7 +543,7 @@ Public Class XmlControl
             objXmlControlsNode = objXmlDoc.SelectSingleNode("//" & mstrTagName & "/ToolStripControls")
         End If
         If objXmlControlsNode IsNot Nothing Then
-            Dim objXmlControlsNodeList As Xml.XmlNodeList = objXmlControlsNode.ChildNodes
+            Dim objXmlControlsNodeList As Xml.XmlNodeList = objXmlControlsNode.SelectNodes("*")
             If objXmlControlsNodeList IsNot Nothing Then
                 If objXmlControlsNodeList.Count > 0 Then
                     '--- get each subitem of Controls node
@@ -557,9 +557,10 @@ Public Class XmlControl
                         objXmlControl.FormClientOffset = New Rectangle(FormClientOffset.Left + Left, FormClientOffset.Top + Top, 0, 0)
                         objXmlControl.Init(mintLevel + 1, Me)
                         intControlIdx = objXmlControl.Parse(objXmlNode.OuterXml)
-                        ' A failing child ends the loop; it and all later siblings are left out.
+                        ' A failing child ends the loop; it and all later siblings are left out,
+                        ' and its result is returned.
                         If intControlIdx <> 0 Then
-                            Exit Function
+                            Return intControlIdx
                         End If
                         ' Names are collection keys, so a duplicate sibling name raises an error,
                         ' which the handler returns as Parse's result.
@@ -1001,7 +1002,7 @@ EH:
         Dim objAssociatedLabel As XmlControl = Nothing
         Select Case ControlType
             Case "TextBox", "ListBox", "CheckedListBox", "ComboBox", "ListView", "TreeView", "DateTimePicker", "MonthCalendar",
-                "DomainUpDown", "NumberUpDown", "TrackBar", "ProgressBar", "RichTextBox", "CrystalReportViewer"
+                "DomainUpDown", "NumericUpDown", "TrackBar", "ProgressBar", "RichTextBox", "CrystalReportViewer"
                 Dim colLabels As List(Of XmlControl) = Nothing
                 Dim colControls As Collection = Nothing
                 If TypeOf Parent Is XmlForm Then

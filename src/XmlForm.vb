@@ -667,7 +667,7 @@ L1:
 		'--- parse controls
 		xNode = xDocForm.SelectSingleNode("//" & mstrType & "/Controls")
 		If xNode IsNot Nothing Then
-			Dim pNodes As XmlNodeList = xNode.ChildNodes
+			Dim pNodes As XmlNodeList = xNode.SelectNodes("*")
 
 			If pNodes IsNot Nothing Then
 				If pNodes.Count > 0 Then
@@ -709,7 +709,7 @@ L1:
 		'--- Load Documented commands and menu items
 		xNode = xDocForm.SelectSingleNode("//" & mstrType & "/Documented/Menus")
 		If xNode IsNot Nothing Then
-			Dim pNodes As XmlNodeList = xNode.ChildNodes
+			Dim pNodes As XmlNodeList = xNode.SelectNodes("*")
 			If pNodes IsNot Nothing Then
 				If pNodes.Count > 0 Then
 					For lngItem = 0 To pNodes.Count - 1
@@ -731,7 +731,7 @@ L1:
 
 		xNode = xDocForm.SelectSingleNode("//" & mstrType & "/Documented/Controls")
 		If xNode IsNot Nothing Then
-			Dim pNodes As XmlNodeList = xNode.ChildNodes
+			Dim pNodes As XmlNodeList = xNode.SelectNodes("*")
 			If pNodes IsNot Nothing Then
 				If pNodes.Count > 0 Then
 					For lngItem = 0 To pNodes.Count - 1
@@ -845,7 +845,7 @@ L2:	If Err.Number = 457 Then
 			If Not String.IsNullOrEmpty(mstrHtmlFullPath) Then
 				.WriteAttributeString("HtmlFileName", System.IO.Path.GetFileName(mstrHtmlFullPath))
 			End If
-			If mintHelpContextId = -1 Then
+			If mintHelpContextId <> 0 Then
 				.WriteAttributeString("HelpContextId", mintHelpContextId)
 			End If
 			If mintNewHelpContextIdsCount > 0 Then
@@ -1134,7 +1134,7 @@ L0:
 
 		xNode = xDocForm.SelectSingleNode("//" & mstrType & "/" & colName)
 		If xNode IsNot Nothing Then
-			pNodes = xNode.ChildNodes
+			pNodes = xNode.SelectNodes("*")
 			If pNodes IsNot Nothing Then
 				If pNodes.Count > 0 Then
 					Dim pNode As XmlNode
@@ -1172,7 +1172,7 @@ L0:
 
 		xNode = xdocform.SelectSingleNode("//" & mstrType & "/" & colName)
 		If xNode IsNot Nothing Then
-			pNodes = xNode.ChildNodes
+			pNodes = xNode.SelectNodes("*")
 			If pNodes IsNot Nothing Then
 				If pNodes.Count > 0 Then
 					Dim pNode As XmlNode

@@ -155,7 +155,7 @@ Err_Item:
             mobjParent = Nothing
 
             If Not (mcolControls Is Nothing) Then
-                Dim objControl As XmlControl
+                Dim objControl As XmlMenu
                 Dim lngIdx As Integer
 
                 For lngIdx = mcolControls.Count To 1 Step -1
@@ -225,7 +225,7 @@ Err_Item:
             objControlsColl = XMLTree.SelectSingleNode("//" & XMLNode_.Name & "/" & WpfMenuControlsCollectionName)
         End If
         If Not objControlsColl Is Nothing Then
-            Dim XMLNodeList_ As XmlNodeList = objControlsColl.ChildNodes
+            Dim XMLNodeList_ As XmlNodeList = objControlsColl.SelectNodes("*")
 
             If Not XMLNodeList_ Is Nothing Then
 
@@ -242,8 +242,8 @@ Err_Item:
                         ret = objXmlCntrl.Parse(XMLNode_.OuterXml)
 
                         ' The remaining siblings are skipped once one child reports a nonzero
-                        ' result.
-                        If ret Then Exit For
+                        ' result, which Parse then returns.
+                        If ret Then Return ret
 
                         ' The key is the child's Name, and Collection keys ignore case. A second
                         ' child with the same name raises an error, which ends Parse with that

@@ -40,11 +40,10 @@ Friend Class CControl
 
     Public Property Name() As String
         Get
-            ' If the name was never set, Properties must hold a "Name" key, because Item throws
-            ' for a missing key. A name found here or taken from Caption is stored for later
-            ' reads.
+            ' If the name was never set, it is read from a "Name" key in Properties, if there is
+            ' one. A name found here or taken from Caption is stored for later reads.
             If String.IsNullOrEmpty(mstrName) = True Then
-                mstrName = mcolProperties.Item("Name")
+                mcolProperties.TryGetValue("Name", mstrName)
             End If
             If String.IsNullOrEmpty(mstrName) = True Then
                 mstrName = Caption

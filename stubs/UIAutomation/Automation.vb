@@ -36,8 +36,9 @@ Namespace System.Windows.Automation
         Public Shared ReadOnly ClassNameProperty As New AutomationProperty
         Public Shared ReadOnly NameProperty As New AutomationProperty
 
-        ''' <summary>The element of a window; here it stands alone, with no children.</summary>
+        ''' <summary>The element of a window; here it stands alone, with no children. A zero handle is no window.</summary>
         Public Shared Function FromHandle(ByVal hwnd As IntPtr) As AutomationElement
+            If hwnd = IntPtr.Zero Then Throw New ArgumentException("The window handle is zero.", NameOf(hwnd))
             Return New AutomationElement
         End Function
 

@@ -30,6 +30,7 @@ Public Class ProcessorTests
         For Each container As String In {"grpContact", "tabDetails_0", "tabDetails_1", "dgvOrders", "grpStartup", "pnlButtons"}
             Assert.True(File.Exists(Path.Combine(sample.RootFolder, "images", container & ".png")), container)
         Next
+        Assert.NotEqual(File.ReadAllBytes(Path.Combine(sample.RootFolder, "images", "tabStartup_0.png")), File.ReadAllBytes(Path.Combine(sample.RootFolder, "images", "tabStartup_1.png")))
         Dim xml As String = sample.Read(Path.Combine("xml_" & Date.Now.ToString("yyMMdd") & "_1", "MainForm.xml"))
         Assert.Contains("<TextBox Name=""txtFirstName"" Caption=""First name"" Bookmark=""lblFirstName""", xml)
         Assert.Contains("<ToolStripMenuItem Name=""mnuExit"" Caption=""Exit""", xml)
@@ -49,6 +50,19 @@ Public Class ProcessorTests
 
         Assert.Equal(0, ide.Windows.Count)
         Assert.False(ide.IsFullScreen)
+    End Sub
+
+    <Fact>
+    Public Sub AFormThatCannotBeDescribedIsLeftOut()
+        Dim sample As New Sample()
+        sample.Settings()
+        Dim ide As New VisualStudio.Ide(Path.Combine(sample.Folder, "GenericApp", "GenericApp.vbproj"), sample.ProjectFile)
+        Dim dialogs As Dialogs = Run(ide)
+
+        Assert.Contains("XmlException", dialogs.Texts(0))
+        Assert.Equal("Help topic pages and screenshots are created for the 3 forms", dialogs.Texts(1))
+        Assert.DoesNotContain("GenericForm", sample.Read("forms.htm"))
+        Assert.Equal(0, ide.Windows.Count)
     End Sub
 
     <Fact>

@@ -136,6 +136,7 @@ Public Class UtilsTests
         Assert.Equal("lblCustomer", field.GetAttribute("Bookmark"))
         Assert.Equal("grpDelivery", CType(written.SelectSingleNode("//GroupBox"), XmlElement).GetAttribute("Bookmark"))
         Assert.Equal("images/Order.png", written.GetAttribute("PicFileName"))
+        Assert.Equal("42", written.GetAttribute("HelpContextId"))
     End Sub
 
     <Fact>
@@ -147,6 +148,20 @@ Public Class UtilsTests
         Dim form As New XmlForm(document, Path.Combine(folder, "images", "Invoice.png"), Path.Combine(folder, "Invoice.htm"))
         Dim item As XmlElement = CType(form.XmlDocument().SelectSingleNode("//ToolStripMenuItem"), XmlElement)
         Assert.Equal("Print…", item.GetAttribute("Caption"))
+    End Sub
+
+    <Fact>
+    Public Sub AMenuWithAnItemThatFailsToParseFailsToo()
+        Dim menu As New XmlMenu
+        Assert.NotEqual(0, menu.Parse("<MenuStrip Name=""mnuMain""><ToolStripControls><ToolStripMenuItem Name=""mnuFile""><ToolStripControls>" & _
+                                      "<ToolStripMenuItem Name=""mnuOpen"" /><ToolStripMenuItem Name=""mnuOpen"" /></ToolStripControls></ToolStripMenuItem></ToolStripControls></MenuStrip>"))
+    End Sub
+
+    <Fact>
+    Public Sub ValuesThatAreNotThereGiveTheirFallback()
+        Assert.Null(New WinFormProperty(New Label(), ComponentModel.TypeDescriptor.GetProperties(GetType(Label))("Tag")).Value)
+        Assert.Equal("OK", New CControl With {.Caption = "OK"}.Name)
+        Assert.Null(WpfWindow.GetWpfDesignPane(IntPtr.Zero))
     End Sub
 
 End Class
