@@ -234,7 +234,7 @@ Public Class Connect
     Dim IsWpfProject As Boolean = False
 
     ' The per-user settings folder under ApplicationData is created before any project check.
-    AppSettingsDir = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Help Generator")
+    AppSettingsDir = AppSettings.AppDataFolder()
     If Not Directory.Exists(AppSettingsDir) Then
       Directory.CreateDirectory(AppSettingsDir)
     End If

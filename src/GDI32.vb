@@ -26,9 +26,9 @@ Friend Module GDI32
 		Dim palNumEntries As Short
 		<VBFixedArray(255)> Dim palPalEntry() As PALETTEENTRY
 		Public Sub Initialize()
-			' RC_PALETTE is &H100, so this sizes the array to 256 entries, indices 0 to 255,
-			' matching VBFixedArray(255). Until Initialize is called, palPalEntry is Nothing.
-			ReDim palPalEntry(RC_PALETTE - 1)
+			' 256 entries, indices 0 to 255, as VBFixedArray(255) declares. Until Initialize is
+			' called, palPalEntry is Nothing.
+			ReDim palPalEntry(255)
 		End Sub
 	End Structure
 	

@@ -241,8 +241,8 @@ Module HelpGenUtils
     Public Function MakeIndexValue(ByVal vstr As String) As String
         ' With a 40 character input, the first 32 characters are kept and "..." is added, giving
         ' 35 characters.
-        If vstr.Length > 32 Then
-            Return Left(vstr, 32) & "..."
+        If vstr.Length > HELP_INDEX_VALUE_MAX_LEN Then
+            Return Left(vstr, HELP_INDEX_VALUE_MAX_LEN) & "..."
         Else
             Return vstr
         End If

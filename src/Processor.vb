@@ -73,19 +73,19 @@ Public Class Processor
 			Dim ProjectTypeSave As String
 			Try
 				ProjectTypeSave = AspNetVersion(project)
-				If Not String.IsNullOrEmpty(ProjectTypeSave) Then Return "ASP.NET"
-				' Upper-casing lets lower-case GUIDs match the upper-case literals.
+				If Not String.IsNullOrEmpty(ProjectTypeSave) Then Return PROJECT_TYPE_ASP_NET
+				' Upper-casing lets lower-case GUIDs match the upper-case constants.
 				Select Case project.Kind.ToUpper()
-					Case "{F184B08F-C81C-45F6-A57F-5ABD9991F28F}"
-						Return "VB.NET"
-					Case "{FAE04EC0-301F-11D3-BF4B-00C04F79EFBC}"
-						Return "C#"
-					Case "{E6FDF86B-F3D1-11D4-8576-0002A516ECE8}"
-						Return "J#"
-					Case "{8BC9CEB8-8B4A-11D0-8D11-00A0C91BC942}"
-						Return "C++"
-					Case "{E24C65DC-7377-472B-9ABA-BC803B73C61A}"
-						Return "ASP.NET"
+					Case PROJECT_KIND_VB_NET
+						Return PROJECT_TYPE_VB_NET
+					Case PROJECT_KIND_CS
+						Return PROJECT_TYPE_CS
+					Case PROJECT_KIND_JS
+						Return PROJECT_TYPE_JS
+					Case PROJECT_KIND_CPP
+						Return PROJECT_TYPE_CPP
+					Case PROJECT_KIND_ASP_NET
+						Return PROJECT_TYPE_ASP_NET
 					Case Else
 						Return "?-" & project.Kind & "-?"
 				End Select
@@ -623,11 +623,11 @@ Public Class Processor
 	''' </summary>
 	Friend Shared Function IsProjectSupported(ByVal project As Project, ByRef kind As ProjectKind) As Boolean
 		kind = ProjectKind.pkUndefined
-		If project.Kind.ToString = "{FAE04EC0-301F-11D3-BF4B-00C04F79EFBC}" Then
+		If project.Kind.ToString = PROJECT_KIND_CS Then
 			kind = ProjectKind.pkCS
-		ElseIf project.Kind.ToString = "{F184B08F-C81C-45F6-A57F-5ABD9991F28F}" Then
+		ElseIf project.Kind.ToString = PROJECT_KIND_VB_NET Then
 			kind = ProjectKind.pkVB
-		ElseIf project.Kind.ToString = "{8BC9CEB8-8B4A-11D0-8D11-00A0C91BC942}" Then
+		ElseIf project.Kind.ToString = PROJECT_KIND_CPP Then
 			kind = ProjectKind.pkCPP
 		End If
 		Return kind > 0
@@ -635,11 +635,11 @@ Public Class Processor
 
 	Friend Shared Function IsProjectSupported(ByVal project As Project) As Boolean
 		Dim kind As ProjectKind = ProjectKind.pkUndefined
-		If project.Kind.ToString = "{FAE04EC0-301F-11D3-BF4B-00C04F79EFBC}" Then
+		If project.Kind.ToString = PROJECT_KIND_CS Then
 			kind = ProjectKind.pkCS
-		ElseIf project.Kind.ToString = "{F184B08F-C81C-45F6-A57F-5ABD9991F28F}" Then
+		ElseIf project.Kind.ToString = PROJECT_KIND_VB_NET Then
 			kind = ProjectKind.pkVB
-		ElseIf project.Kind.ToString = "{8BC9CEB8-8B4A-11D0-8D11-00A0C91BC942}" Then
+		ElseIf project.Kind.ToString = PROJECT_KIND_CPP Then
 			kind = ProjectKind.pkCPP
 		End If
 		Return kind > 0
@@ -824,7 +824,7 @@ Public Class Processor
 	''' built alongside it is LI, Forms OBJECT, UL, then one LI per form.
 	''' </summary>
 	Private Sub CreateFormsFile()
-		Dim formsFile As String = Path.Combine(AppSettings.RootFolder, "forms.htm")
+		Dim formsFile As String = Path.Combine(AppSettings.RootFolder, AppSettings.FORMS_FILE)
 		If File.Exists(formsFile) Then Return
 		If _xmlForms.Count = 0 Then Return
 		Dim htDoc As HtmlDocument = CreateHtmlDocument("Forms")
@@ -839,7 +839,7 @@ Public Class Processor
 			.Indentation = 4
 		End With
 		xmlw.WriteStartElement("LI")
-		WriteNodeHHC("Forms", "forms.htm", xmlw)
+		WriteNodeHHC("Forms", AppSettings.FORMS_FILE, xmlw)
 		xmlw.WriteStartElement("UL")
 		For Each xmlForm As XmlForm In _xmlForms
 			Dim liNode As HtmlNode = htDoc.CreateElement("li")
@@ -1103,7 +1103,7 @@ Public Class Processor
 	''' </summary>
 	Private Sub CopyHelpFileTo(ByVal startupProjects As List(Of EnvDTE.Project))
 		If startupProjects Is Nothing Then Return
-		Dim fileForBuilder As String = Path.Combine(AppSettings.RootFolder, "CopyHelpFileTo.txt")
+		Dim fileForBuilder As String = Path.Combine(AppSettings.RootFolder, AppSettings.FILE_WITH_TARGET_FOLDERS_FOR_CHM)
 		Using sw As New StreamWriter(fileForBuilder, False, System.Text.Encoding.Default)
 			For Each proj As EnvDTE.Project In startupProjects
 				sw.WriteLine(GetProjectOutputBuildFolder(proj))

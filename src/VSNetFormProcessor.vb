@@ -335,7 +335,7 @@ GetControlNameExit:
     End Function
     Private Function DisplayModel() As Integer
 
-        Return 1
+        Return VBIDE_vbext_VBADisplayModel_vbext_dm_MDI
 
     End Function
     ''' <summary>
@@ -1638,37 +1638,37 @@ GetControlHelpContextIdError:
         Dim role As Integer = 0
         Select Case controlTypeName
             Case "Button"
-                role = 43
+                role = ROLE_PUSHBUTTON
             Case "TextBox", "PasswordBox"
-                role = 42
+                role = ROLE_TEXT
                 'Control type
             Case "ComboBox"
-                role = 46
+                role = ROLE_COMBOBOX
             Case "ListBox", "ListView"
-                role = 33
+                role = ROLE_LIST
             Case "RadioButton"
-                role = 45
+                role = ROLE_RADIOBUTTON
             Case "CheckBox"
-                role = 44
+                role = ROLE_CHECKBUTTON
                 'Navigating containers
             Case "TabControl"
-                role = 60
+                role = ROLE_PAGETABLIST
             Case "TabItem"
-                role = 37
+                role = ROLE_PAGETAB
             Case "RichTextBox"
-                role = 15
+                role = ROLE_DOCUMENT
             Case "GroupBox"
-                role = 20
+                role = ROLE_GROUPING
             Case "Frame"
-                role = 16
+                role = ROLE_PANE
             Case "TreeView"
-                role = 35
+                role = ROLE_OUTLINE
             Case "ToolBar"
-                role = 22
+                role = ROLE_TOOLBAR
             Case "Menu"
-                role = 2
+                role = ROLE_MENUBAR
             Case "MenuItem"
-                role = 12
+                role = ROLE_MENUITEM
         End Select
         If role > 0 Then
             accessibleName = RoleToString(role)

@@ -525,7 +525,7 @@ Friend Class WinForm
     End Property
     Public ReadOnly Property ScaleMode() As Integer
         Get
-            Return 1
+            Return ScaleModeConstants.vbTwips
         End Get
     End Property
 #End Region
@@ -630,7 +630,7 @@ Friend Class WinForm
                             ' Only a HelpProvider sited as "HelpProviderHG" is recognised, the
                             ' name AddHelpProvider gives it. Any other HelpProvider on the form is
                             ' ignored, so a second one is never reused.
-                            If TypeOf cmp Is HelpProvider AndAlso cmp.Site.Name = "HelpProviderHG" Then
+                            If TypeOf cmp Is HelpProvider AndAlso cmp.Site.Name = HELP_PROVIDER_COMPONENT_NAME Then
                                 Return CType(cmp, HelpProvider)
                             End If
                         Next
@@ -650,7 +650,7 @@ Friend Class WinForm
                 dsg = CType(mwin.Object, IDesignerHost)
                 ' Created through the designer host so the provider is sited on the form's design
                 ' surface.
-                prv = CType(dsg.CreateComponent(GetType(HelpProvider), "HelpProviderHG"), HelpProvider)
+                prv = CType(dsg.CreateComponent(GetType(HelpProvider), HELP_PROVIDER_COMPONENT_NAME), HelpProvider)
             End If
             Return prv
         Catch ex As Exception

@@ -595,7 +595,7 @@ L1:
 			' Without a Form root this error goes to L2, and Parse returns -2147221502.
 			Err.Raise(-2147221502, "XmlForm.Parse", "Undefined source object tag")
 		Else
-			mintSourceObjectType = 2
+			mintSourceObjectType = OBJECT_TYPE_FORM
 			mstrType = "Form"
 		End If
 
@@ -1230,7 +1230,7 @@ L0:
 		' last.
 		For Each pctlControl In Controls
 			Select Case SourceProjectType
-				Case "VB.NET", "C#", "J#", "C++"
+				Case PROJECT_TYPE_VB_NET, PROJECT_TYPE_CS, PROJECT_TYPE_JS, PROJECT_TYPE_CPP
 					RecalcVSNetPageControlAttributes(pctlControl)
 			End Select
 		Next pctlControl
@@ -1428,7 +1428,7 @@ L25:	Resume L24
 		' A window with a border gets four border widths. BorderStyle 0, and the -1 set for a
 		' missing attribute, give no horizontal offset.
 		If BorderStyle > 0 Then
-			FormClientAreaOffsetX = pobjNCM.BorderWidth * 4
+			FormClientAreaOffsetX = pobjNCM.BorderWidth * BORDER_WIDTH_MULTIPLIER
 		Else
 			FormClientAreaOffsetX = 0
 		End If
@@ -1442,7 +1442,7 @@ L25:	Resume L24
 		' bordered window, plus one menu bar height when any menu was parsed.
 		FormClientAreaOffsetY = pobjNCM.GetFormNCM(BorderStyle)
 		If BorderStyle > 0 Then
-			FormClientAreaOffsetY += pobjNCM.BorderWidth * 4
+			FormClientAreaOffsetY += pobjNCM.BorderWidth * BORDER_WIDTH_MULTIPLIER
 		End If
 
 		If Menus.Count > 0 Then
