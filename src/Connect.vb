@@ -264,28 +264,28 @@ Public Class Connect
         ' If this key or value cannot be read, the exception is swallowed by the empty Catch and
         ' generation continues without either prompt.
         Const WPFCURRENTUSERKEY As String = "Software\Microsoft\VisualStudio\9.0\XamlEditor"
-        Const MAXICS As String = "MaximizeXamlEditor"
+        Const MAXIMIZEXAMLEDITOR As String = "MaximizeXamlEditor"
 
         Dim regKey As RegistryKey = Registry.CurrentUser.OpenSubKey(WPFCURRENTUSERKEY, RegistryKeyPermissionCheck.ReadSubTree, System.Security.AccessControl.RegistryRights.ExecuteKey)
-        Dim strTmp1 As String = CType(regKey.GetValue(MAXICS, "False"), String)
+        Dim strMaximize As String = CType(regKey.GetValue(MAXIMIZEXAMLEDITOR, "False"), String)
         regKey.Close()
-        Dim bVal2 As Boolean = False
-        ' A missing value defaults to "False", and an unparseable one leaves bVal2 False.
-        Boolean.TryParse(strTmp1, bVal2)
+        Dim fMaximize As Boolean = False
+        ' A missing value defaults to "False", and an unparseable one leaves fMaximize False.
+        Boolean.TryParse(strMaximize, fMaximize)
 
         ' Documents that always open in full XAML view show no designer surface to capture, so the
         ' run stops.
-        If bVal2 Then
+        If fMaximize Then
           MessageBox.Show("For the Help Generator to be able to take screenshots you must allow Design view in the WPF Designer" & vbCrLf & _
                                  "Click Tools > Options, check the 'Show all settings', navigate to Text Editor > XAML > Miscellaneous, uncheck the 'Always open documents in full XAML view' option.", _
                                  AppSettings.AppProduct, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
           Exit Sub
         Else
-          Dim choice3 As Integer = MessageBox.Show("To get usable screenshots make sure the WPF Designer has Design view selected and Collapse Pane." & vbCrLf & _
+          Dim choice As DialogResult = MessageBox.Show("To get usable screenshots make sure the WPF Designer has Design view selected and Collapse Pane." & vbCrLf & _
                                           "Is this Ok and you want to continue?", _
                                  AppSettings.AppProduct, MessageBoxButtons.OKCancel, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-          If choice3 = MsgBoxResult.Cancel Then
+          If choice = DialogResult.Cancel Then
             Exit Sub
           End If
         End If

@@ -285,15 +285,15 @@ Module HelpGenUtils
         Dim newFileName As String = NormalizeText(Path.GetFileNameWithoutExtension(item.FileName))
 
         Dim i As Integer = 0
-        Dim htParas As String = Path.Combine(AppSettings.XmlFolder, newFileName & ".xml")
+        Dim htXml As String = Path.Combine(AppSettings.XmlFolder, newFileName & ".xml")
         Dim htPage As String = Path.Combine(AppSettings.RootFolder, newFileName & ".htm")
         Dim htPic As String = Path.Combine(AppSettings.PictureFolder, newFileName & ".png")
         While True
             ' One suffix number is shared by the xml, htm and png names. It rises until none of
             ' the three files exists, so "Main Form.vb" can become "Main_Form_1" for all three.
-            If File.Exists(htParas) Or File.Exists(htPage) Or File.Exists(htPic) Then
+            If File.Exists(htXml) Or File.Exists(htPage) Or File.Exists(htPic) Then
                 i += 1
-                htParas = Path.Combine(AppSettings.XmlFolder, newFileName & "_" & i & ".xml")
+                htXml = Path.Combine(AppSettings.XmlFolder, newFileName & "_" & i & ".xml")
                 htPage = Path.Combine(AppSettings.RootFolder, newFileName & "_" & i & ".htm")
                 htPic = Path.Combine(AppSettings.PictureFolder, newFileName & "_" & i & ".png")
             Else

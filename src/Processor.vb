@@ -431,7 +431,7 @@ Public Class Processor
 
 	''' <summary>
 	''' Recursive. For a TabControl, the live control is looked up so each TabPage can be
-	''' selected before it is captured. The counter b advances only on TabPage children, so
+	''' selected before it is captured. The page counter advances only on TabPage children, so
 	''' SelectedIndex follows page order: two TabPage children get indexes 0 and 1. A failure on
 	''' one page is swallowed and the next page is still tried.
 	''' </summary>
@@ -451,29 +451,29 @@ Public Class Processor
 			If Len(xmlControl.PicFullPath) > 0 Then
 				Dim fileName As String = xmlControl.PicFullPath
 				Dim rCtl As XmlControl = xmlControl
-				Dim cnrScnht As Image
+				Dim picture As Image
 				' TabPage bounds are used as stored. Other controls are shifted by the form's
 				' client-area offset: a Left of 10 with an offset Left of 4 is captured at 14.
 				If xmlControl.ControlType = "TabPage" Then
-					cnrScnht = ScreenshotHelper.CaptureWindow(frmActual.Handle, True, rCtl.Left, rCtl.Top, rCtl.Width, rCtl.Height)
+					picture = ScreenshotHelper.CaptureWindow(frmActual.Handle, True, rCtl.Left, rCtl.Top, rCtl.Width, rCtl.Height)
 				Else
-					cnrScnht = ScreenshotHelper.CaptureWindow(frmActual.Handle, True, rCtl.Left + rCtl.FormClientOffset.Left, rCtl.Top + rCtl.FormClientOffset.Top, rCtl.Width, rCtl.Height)
+					picture = ScreenshotHelper.CaptureWindow(frmActual.Handle, True, rCtl.Left + rCtl.FormClientOffset.Left, rCtl.Top + rCtl.FormClientOffset.Top, rCtl.Width, rCtl.Height)
 				End If
 				rCtl = Nothing
-				cnrScnht.Save(fileName, ImageFormat.Png)
-				cnrScnht.Dispose()
+				picture.Save(fileName, ImageFormat.Png)
+				picture.Dispose()
 				Application.DoEvents()
 			End If
 		Catch ex As Exception
 			ReportError(ex)
 		End Try
 		If Not tctl Is Nothing Then
-			Dim b As Integer = 0
+			Dim pageIndex As Integer = 0
 			For Each ctrl As XmlControl In xmlControl.Controls
 				Try
 					If ctrl.ControlType.StartsWith("TabPage") Then
-						tctl.SelectedIndex = b
-						b = b + 1
+						tctl.SelectedIndex = pageIndex
+						pageIndex = pageIndex + 1
 						Application.DoEvents()
 						TakeWinFormControlScreenshot(frmActual, xmlForm, ctrl)
 						Application.DoEvents()
@@ -541,11 +541,11 @@ Public Class Processor
 			End If
 		End If
 		If Not rctl.ParentObjectIsForm Then
-			Dim nHctl As XmlControl = DirectCast(rctl.Parent, XmlControl)
-			res = GetControlFullPath(nHctl) & "." & res
+			Dim parentControl As XmlControl = DirectCast(rctl.Parent, XmlControl)
+			res = GetControlFullPath(parentControl) & "." & res
 		Else
-			Dim nfrm As XmlForm = DirectCast(rctl.Parent, XmlForm)
-			res = nfrm.Type_ & "." & nfrm.Name & "." & res
+			Dim parentForm As XmlForm = DirectCast(rctl.Parent, XmlForm)
+			res = parentForm.Type_ & "." & parentForm.Name & "." & res
 		End If
 		Return res
 	End Function

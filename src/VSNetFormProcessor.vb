@@ -51,7 +51,7 @@ Friend Class VSNetFormProcessor
     ''' At runtime this does nothing. At design time it closes the designer window, saving
     ''' changes only when vfSave is True.
     ''' </summary>
-    Friend Sub formActualClose(ByRef robjComp As Object, ByRef rfrm As Object, Optional ByVal vfSave As Boolean = False)
+    Friend Sub ActualFormClose(ByRef robjComp As Object, ByRef rfrm As Object, Optional ByVal vfSave As Boolean = False)
         Dim formActual As WinForm = DirectCast(rfrm, WinForm)
         If Not mfIsRuntime Then
 
@@ -342,13 +342,13 @@ GetControlNameExit:
     ''' Returns Nothing when robjComp is not a WinForm. Otherwise it activates the designer
     ''' window even when mfIsRuntime is True.
     ''' </summary>
-    Friend Function FindformActualOfComponent(ByRef robjComp As Object, Optional ByVal vfHidden As Boolean = False, Optional ByVal vfForceOpenInDesignView As Boolean = False) As Object
+    Friend Function FindActualFormOfComponent(ByRef robjComp As Object, Optional ByVal vfHidden As Boolean = False, Optional ByVal vfForceOpenInDesignView As Boolean = False) As Object
 
         Dim formActual As WinForm
         'This code should be refactored and merged with DesignerFormProcessor and WxxxProcessors
         'The vfHidden parameter was defined to add support to complete VSNet solutions which have hidden parts, including help sections
         'If the component could not be located or is not a match then exit
-        On Error GoTo FindformActualOfComponentError
+        On Error GoTo FindActualFormOfComponentError
 
         'Is this a VB object?
 
@@ -361,7 +361,7 @@ GetControlNameExit:
         myDoevents()
         Return formActual
 
-FindformActualOfComponentError:
+FindActualFormOfComponentError:
         Return Nothing
     End Function
     Private Function FindActualReportOfComponent(ByRef robjComp As Object, Optional ByVal vfHidden As Boolean = False, Optional ByVal vfForceOpenInDesignView As Boolean = False) As Object
@@ -525,7 +525,7 @@ FindformActualOfComponentError:
     ''' Only the component type 1 counts as a form.
     ''' </summary>
     Private Function IsCorrectTypeForAForm(ByRef TypeComponent As Integer) As Boolean
-        'Description:   Returns true of the type of component matches the type of object we're looking for in FindformActualOfComponent
+        'Description:   Returns true of the type of component matches the type of object we're looking for in FindActualFormOfComponent
 
         On Error GoTo IsCorrectTypeForAFormError
         IsCorrectTypeForAForm = True
@@ -1289,7 +1289,7 @@ GetControlHelpContextIdError:
         strControlClass = info.ClassName
 
         xmlTextWriter.WriteStartElement(strControlClass)
-        WriteXmlAttributesForForAutomationElementNode(xmlTextWriter, intLevel + 1, ctl, formActual)
+        WriteXmlAttributesForAutomationElementNode(xmlTextWriter, intLevel + 1, ctl, formActual)
         ' ctl is typed AutomationElement, so this uses the WPF overload that walks automation
         ' children.
         c = ControlsCollectionGet(ctl).Items
@@ -1309,7 +1309,7 @@ GetControlHelpContextIdError:
     ''' Writes the attributes of a WPF element. TabIndex, Index and TabPageIndex are passed as
     ''' -1 so that ControlAttributesXML leaves them out.
     ''' </summary>
-    Friend Sub WriteXmlAttributesForForAutomationElementNode(ByRef xmlTextWriter As System.Xml.XmlTextWriter, _
+    Friend Sub WriteXmlAttributesForAutomationElementNode(ByRef xmlTextWriter As System.Xml.XmlTextWriter, _
                                                         ByVal intLevel As Integer, _
                                                         ByVal element As AutomationElement, _
                                                         ByVal formActual As WinForm)

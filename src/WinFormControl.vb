@@ -365,15 +365,15 @@ Friend Class WinFormControl
 
     Public ReadOnly Property Width() As Integer
         Get
-            Dim iWf As Integer = 0
+            Dim iWidth As Integer = 0
             If mfIsComponent = False AndAlso mctl IsNot Nothing Then
                 Try
-                    iWf = mctl.GetType.InvokeMember("Width", Reflection.BindingFlags.GetProperty, Nothing, mctl, Nothing)
+                    iWidth = mctl.GetType.InvokeMember("Width", Reflection.BindingFlags.GetProperty, Nothing, mctl, Nothing)
                 Catch ex As Exception
 
                 End Try
             End If
-            Return iWf
+            Return iWidth
         End Get
     End Property
 
@@ -382,24 +382,24 @@ Friend Class WinFormControl
     ''' </summary>
     Public ReadOnly Property Height() As Integer
         Get
-            Dim iHf As Integer = 0
+            Dim iHeight As Integer = 0
             If mfIsComponent = False AndAlso mctl IsNot Nothing Then
                 If mfIsGridViewColumn = False Then
                     Try
-                        iHf = mctl.GetType.InvokeMember("Height", Reflection.BindingFlags.GetProperty, Nothing, mctl, Nothing)
+                        iHeight = mctl.GetType.InvokeMember("Height", Reflection.BindingFlags.GetProperty, Nothing, mctl, Nothing)
                     Catch ex As Exception
 
                     End Try
                 Else
                     Try
                         Dim dgv As System.Windows.Forms.DataGridView = mctl.GetType.InvokeMember("DataGridView", Reflection.BindingFlags.GetProperty, Nothing, mctl, Nothing)
-                        iHf = dgv.ColumnHeadersHeight
+                        iHeight = dgv.ColumnHeadersHeight
                     Catch ex As Exception
 
                     End Try
                 End If
             End If
-            Return iHf
+            Return iHeight
         End Get
     End Property
 

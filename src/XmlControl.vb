@@ -369,8 +369,8 @@ Public Class XmlControl
     '------------------------------------------------------------
     '--- Initialize an object (usually before being parsed in order to setup
     '--- mobjParent)
-    '--- In (time out control): vlngLevel, the form tree level
-    '--- In (time out control): robjParent, parent object of this control (Form or another control)
+    '--- In: vlngLevel, the form tree level
+    '--- In: robjParent, parent object of this control (Form or another control)
     '--- return: 0
     '------------------------------------------------------------
     Public Function Init(ByVal vlngLevel As Integer, ByRef robjParent As Object) As Integer

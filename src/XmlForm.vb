@@ -583,7 +583,7 @@ L1:
 		Dim prctlMenu As XmlMenu
 		Dim lngCollItem As Integer
 		Dim lngItem As Integer 'Tabs item
-		Dim pdefFormHtmlContolDef As FormHtmlControlDef
+		Dim pdefFormHtmlControlDef As FormHtmlControlDef
 		Dim pstrItemBookmarkName$
 
 		On Error GoTo L2
@@ -714,16 +714,16 @@ L1:
 				If pNodes.Count > 0 Then
 					For lngItem = 0 To pNodes.Count - 1
 						xNode = pNodes.Item(lngItem)
-						pdefFormHtmlContolDef = New FormHtmlControlDef
-						lngCollItem = pdefFormHtmlContolDef.ParseXML(xNode.OuterXml)
+						pdefFormHtmlControlDef = New FormHtmlControlDef
+						lngCollItem = pdefFormHtmlControlDef.ParseXML(xNode.OuterXml)
 						' A documented menu item that fails to parse ends the whole Parse, so
 						' Documented/Controls is not read.
 						If lngCollItem <> 0 Then
 							GoTo L1
 						End If
-						pdefFormHtmlContolDef.FormName = Name
-						pstrItemBookmarkName = pdefFormHtmlContolDef.BookmarkName
-						mcolDocumentedMenus.Add(pdefFormHtmlContolDef, pstrItemBookmarkName)
+						pdefFormHtmlControlDef.FormName = Name
+						pstrItemBookmarkName = pdefFormHtmlControlDef.BookmarkName
+						mcolDocumentedMenus.Add(pdefFormHtmlControlDef, pstrItemBookmarkName)
 					Next lngItem 'doc menu item
 				End If
 			End If
@@ -736,24 +736,24 @@ L1:
 				If pNodes.Count > 0 Then
 					For lngItem = 0 To pNodes.Count - 1
 						xNode = pNodes.Item(lngItem)
-						pdefFormHtmlContolDef = New FormHtmlControlDef
-						lngCollItem = pdefFormHtmlContolDef.ParseXML(xNode.OuterXml)
+						pdefFormHtmlControlDef = New FormHtmlControlDef
+						lngCollItem = pdefFormHtmlControlDef.ParseXML(xNode.OuterXml)
 						If lngCollItem <> 0 Then
 							Exit For
 						End If
-						pdefFormHtmlContolDef.FormName = Name
+						pdefFormHtmlControlDef.FormName = Name
 						' A documented item whose name matches a parsed menu is flagged IsMenu
 						' before it is stored. Menus are parsed earlier, so GetMenu can find them
 						' here. An item that fails to parse ends only this loop.
-						If pdefFormHtmlContolDef.IsMenu Then
-							AddDocumentedControl(pdefFormHtmlContolDef, pdefFormHtmlContolDef.BookmarkName)
+						If pdefFormHtmlControlDef.IsMenu Then
+							AddDocumentedControl(pdefFormHtmlControlDef, pdefFormHtmlControlDef.BookmarkName)
 						Else
-							prctlMenu = GetMenu(pdefFormHtmlContolDef.BookmarkName)
+							prctlMenu = GetMenu(pdefFormHtmlControlDef.BookmarkName)
 							If prctlMenu IsNot Nothing Then
-								pdefFormHtmlContolDef.IsMenu = True
-								AddDocumentedControl(pdefFormHtmlContolDef, pdefFormHtmlContolDef.BookmarkName)
+								pdefFormHtmlControlDef.IsMenu = True
+								AddDocumentedControl(pdefFormHtmlControlDef, pdefFormHtmlControlDef.BookmarkName)
 							End If
-							AddDocumentedControl(pdefFormHtmlContolDef, pdefFormHtmlContolDef.BookmarkName)
+							AddDocumentedControl(pdefFormHtmlControlDef, pdefFormHtmlControlDef.BookmarkName)
 							prctlMenu = Nothing
 						End If
 					Next lngItem 'doc control item
