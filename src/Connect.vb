@@ -11,7 +11,6 @@ Imports Microsoft.VisualStudio.CommandBars
 
 Imports VSLangProj
 
-Imports callanex.VS
 Imports hgutils.Utils
 
 ''' <summary>The object for implementing an tools "Add-in".</summary>
@@ -229,8 +228,6 @@ Public Class Connect
   Private Sub OpenStartUpDialog()
     Dim AppSettingsDir As String
 
-    Dim pjs As New Collection
-
     Dim IsWpfProject As Boolean = False
 
     ' The per-user settings folder under ApplicationData is created before any project check.
@@ -379,11 +376,8 @@ Class ControlsCollection
       mcolControls.Add(TheControl)
     Else
       Dim i As Integer
-      Dim objThisCtrl As Object
 
       For i = 1 To mcolControls.Count
-        objThisCtrl = mcolControls.Item(i)
-
         mcolControls.Add(TheControl, , i)
 
         Exit Sub

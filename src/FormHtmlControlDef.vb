@@ -31,7 +31,7 @@ Friend Class FormHtmlControlDef
 
   Friend Property IsMenu() As Boolean
     Get
-      IsMenu = (mfIsMenu)
+      IsMenu = mfIsMenu
     End Get
     Set(ByVal Value As Boolean)
       mfIsMenu = Value

@@ -448,8 +448,7 @@ Friend Module GlobalDefsAndVars
         If strVal.Length Then
             Return strVal
         End If
-        Dim strValue As String = App_Path()
-        Return Path.Combine(strValue, "Templates")
+        Return Path.Combine(App_Path(), "Templates")
     End Function
 
     ''' <summary>

@@ -9,7 +9,6 @@ Module HelpGenUtils
     ''' </summary>
     Friend Function CorrectXml(ByVal xml As String) As String
         xml = xml.Replace("&amp;#", "&#")
-        xml = xml.Replace("&amp;#", "&#")
         xml = xml.Replace("&amp;gt;", "&gt;")
         xml = xml.Replace("&amp;lt;", "&lt;")
         xml = xml.Replace("&amp;quot;", "&quot;")
@@ -335,9 +334,8 @@ Module HelpGenUtils
   
     Friend Function IsInteger(ByVal value As String) As Boolean
         If String.IsNullOrEmpty(value) Then Return False
-        Dim testValue As String = value
         Dim i As Integer = 0
-        Return Integer.TryParse(testValue, i)
+        Return Integer.TryParse(value, i)
     End Function
 
     Friend Function ToInteger(ByVal value As String) As Integer
@@ -352,9 +350,8 @@ Module HelpGenUtils
 
     Friend Function IsBoolean(ByVal value As String) As Boolean
         If String.IsNullOrEmpty(value) Then Return False
-        Dim testValue As String = value
         Dim b As Boolean = False
-        Return Boolean.TryParse(testValue, b)
+        Return Boolean.TryParse(value, b)
     End Function
 
     Friend Function ToBoolean(ByVal value As String) As Boolean

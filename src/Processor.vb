@@ -70,10 +70,8 @@ Public Class Processor
 	''' </summary>
 	Private ReadOnly Property ProjectType(ByVal project As EnvDTE.Project) As String
 		Get
-			Dim ProjectTypeSave As String
 			Try
-				ProjectTypeSave = AspNetVersion(project)
-				If Not String.IsNullOrEmpty(ProjectTypeSave) Then Return PROJECT_TYPE_ASP_NET
+				If Not String.IsNullOrEmpty(AspNetVersion(project)) Then Return PROJECT_TYPE_ASP_NET
 				' Upper-casing lets lower-case GUIDs match the upper-case constants.
 				Select Case project.Kind.ToUpper()
 					Case PROJECT_KIND_VB_NET
@@ -193,8 +191,7 @@ Public Class Processor
 			If File.Exists(AppSettings.HelpProjectFile) Then
 				UpdateIndexFile()
 				CopyHelpFileTo(GetStartupProjects(solutionObject))
-				Dim HASEditor As String = HelpEditorPath()
-				If File.Exists(HASEditor) Then
+				If File.Exists(HelpEditorPath()) Then
 					OpenHelpEditor(AppSettings.HelpProjectFile)
 					Return
 				End If
@@ -450,16 +447,14 @@ Public Class Processor
 			' visited.
 			If Len(xmlControl.PicFullPath) > 0 Then
 				Dim fileName As String = xmlControl.PicFullPath
-				Dim rCtl As XmlControl = xmlControl
 				Dim picture As Image
 				' TabPage bounds are used as stored. Other controls are shifted by the form's
 				' client-area offset: a Left of 10 with an offset Left of 4 is captured at 14.
 				If xmlControl.ControlType = "TabPage" Then
-					picture = ScreenshotHelper.CaptureWindow(frmActual.Handle, True, rCtl.Left, rCtl.Top, rCtl.Width, rCtl.Height)
+					picture = ScreenshotHelper.CaptureWindow(frmActual.Handle, True, xmlControl.Left, xmlControl.Top, xmlControl.Width, xmlControl.Height)
 				Else
-					picture = ScreenshotHelper.CaptureWindow(frmActual.Handle, True, rCtl.Left + rCtl.FormClientOffset.Left, rCtl.Top + rCtl.FormClientOffset.Top, rCtl.Width, rCtl.Height)
+					picture = ScreenshotHelper.CaptureWindow(frmActual.Handle, True, xmlControl.Left + xmlControl.FormClientOffset.Left, xmlControl.Top + xmlControl.FormClientOffset.Top, xmlControl.Width, xmlControl.Height)
 				End If
-				rCtl = Nothing
 				picture.Save(fileName, ImageFormat.Png)
 				picture.Dispose()
 				Application.DoEvents()
@@ -500,7 +495,7 @@ Public Class Processor
 		Dim found_ctrl As Control = Nothing
 		Dim CollectionOfControls As System.Windows.Forms.Control.ControlCollection = Nothing
 		If controlPath.Length = 0 Then Return found_ctrl
-		Dim lparts() As String = controlPath.Split(CChar("."))
+		Dim lparts() As String = controlPath.Split("."c)
 		For p As Integer = 3 To lparts.Length Step 2
 			found_ctrl = Nothing
 			Dim FoundControl As Boolean = False

@@ -45,7 +45,7 @@ Friend Class VSNetFormProcessor
         End If
         ' IntPtr.ToInt32 throws OverflowException in a 64-bit process when the handle value
         ' does not fit in 32 bits.
-        Return CType(formActual.Handle, IntPtr).ToInt32()
+        Return formActual.Handle.ToInt32()
     End Function
     ''' <summary>
     ''' At runtime this does nothing. At design time it closes the designer window, saving
@@ -294,11 +294,6 @@ GetControlNameExit:
         Dim colControls As New ControlsCollection
         Dim lstElements As New System.Collections.Generic.List(Of AutomationElement)
         WpfWindow.GetChilds(element, lstElements, True)
-        Try
-            Dim lngControlsCount As Integer = lstElements.Count
-        Catch ex As Exception
-            Return colControls
-        End Try
 
         ' The Try is per element, so an element whose Current.ClassName cannot be read, for
         ' example after it left the tree, is skipped.
@@ -452,12 +447,8 @@ FindActualFormOfComponentError:
 
         Try
 
-            Dim singTwipsPerPixelX As Double = 1
-            Dim singTwipsPerPixelY As Double = 1
             Dim lngColumnIdx As Integer
             Dim lngRowIdx As Integer
-            Dim lngMaxColumnCount As Integer
-            Dim lngMaxRowCount As Integer
             Dim lngTabsQty As Integer
             Dim lngTabsPerRow As Integer
             Dim singTabFixedHeight As Single
@@ -488,10 +479,10 @@ FindActualFormOfComponentError:
 
             ' Tab 4 in that example sits in column 4 Mod 3 = 1, so its Left is 1 * 50 + C.Left
             ' and its Top is 0 * height + C.Top.
-            rlngLeft = CInt((lngColumnIdx * singTabFixedWidth + C.Left))
-            rlngTop = CInt((lngRowIdx * singTabFixedHeight + C.Top))
-            rlngWidth = CInt((singTabFixedWidth))
-            rlngHeight = CInt((singTabFixedHeight))
+            rlngLeft = CInt(lngColumnIdx * singTabFixedWidth + C.Left)
+            rlngTop = CInt(lngRowIdx * singTabFixedHeight + C.Top)
+            rlngWidth = CInt(singTabFixedWidth)
+            rlngHeight = CInt(singTabFixedHeight)
         Catch ex As Exception
         End Try
     End Sub
@@ -507,8 +498,7 @@ FindActualFormOfComponentError:
         Try
             'Special case for caption
             If vstrPropertyName = "Caption" Then
-                Dim fReturn As Boolean = robjComp.HasCaption
-                Return fReturn
+                Return robjComp.HasCaption
             End If
         Catch ex As Exception
         End Try
@@ -844,10 +834,10 @@ ControlAssociatedLabelExit:
 
 GetObjectRectangleError:
         Err.Clear()
-        GetObjectRectangle.Left = CSng(0)
-        GetObjectRectangle.Width = CSng(0)
-        GetObjectRectangle.Top = CSng(0)
-        GetObjectRectangle.Height = CSng(0)
+        GetObjectRectangle.Left = 0
+        GetObjectRectangle.Width = 0
+        GetObjectRectangle.Top = 0
+        GetObjectRectangle.Height = 0
     End Function
     Private ReadOnly Property myContainer(ByVal robj As Object) As Object
         Get
@@ -1218,7 +1208,7 @@ ObjectIsFormError:
 
         With xmlTextWriter
 
-            .WriteStartElement(CType(oMenuItem.Current.ClassName, String))
+            .WriteStartElement(oMenuItem.Current.ClassName)
             .WriteAttributeString("Name", NameOfAutomationElement(oMenuItem, formActual))
             .WriteAttributeString("Caption", ReplaceSpecialChars(oMenuItem.Current.Name))
 
@@ -1363,13 +1353,9 @@ GetControlHelpContextIdError:
         Dim lngWidth As Integer
         Dim lngHeight As Integer
         Dim lngTabIdx As Integer
-        Dim lngTabPageWidth As Integer
-        Dim lngTabPageHeight As Integer
         Dim strTabArea As String = String.Empty
         Dim strTabCaption As String = String.Empty
         Dim strControlName As String = String.Empty
-        Dim strAccName As String = String.Empty
-        Dim strAccDescr As String = String.Empty
 
         Dim strAccessibleName As String = String.Empty
         Dim strAccessibleDescr As String = String.Empty
@@ -1379,7 +1365,6 @@ GetControlHelpContextIdError:
         Dim objTab As Object
         Dim lngTabPageIdx As Integer
         Dim CollChildControls As Object
-        Dim intTabLeft As Integer
         Dim intTabTop As Integer
         Dim intTabWidth As Integer
         Dim intTabHeight As Integer
@@ -1578,7 +1563,7 @@ GetControlHelpContextIdError:
             .WriteAttributeString("AccessibleName", ReplaceSpecialChars(vstrAccessibleName))
             .WriteAttributeString("AccessibleDescription", ReplaceSpecialChars(vstrAccessibleDescription))
             .WriteAttributeString("Location", vintLeft & ", " & vintTop)
-            .WriteAttributeString("Size", vintWidth & ", " & (vintHeight))
+            .WriteAttributeString("Size", vintWidth & ", " & vintHeight)
             If Len(vstrTabPageTabArea) > 0 Then
                 .WriteAttributeString("TabPageTab", vstrTabPageTabArea)
             End If
@@ -1588,7 +1573,7 @@ GetControlHelpContextIdError:
                 .WriteAttributeString("TabIndex", vintTabIndex)
             End If
             If vintIndex > 0 Then
-                .WriteAttributeString("Index", (vintIndex))
+                .WriteAttributeString("Index", vintIndex)
             End If
             If Len(vstrParentControlName) > 0 Then
                 .WriteAttributeString("ParentControlName", vstrParentControlName)
@@ -1597,10 +1582,10 @@ GetControlHelpContextIdError:
                 .WriteAttributeString("OriginalClassName", vstrOriginalControlTypeName)
             End If
             If vintLevel > 0 Then
-                .WriteAttributeString("Level", (vintLevel))
+                .WriteAttributeString("Level", vintLevel)
             End If
             If vintTabPageIndex > -1 Then
-                .WriteAttributeString("TabPageIndex", (vintTabPageIndex))
+                .WriteAttributeString("TabPageIndex", vintTabPageIndex)
             End If
         End With
     End Sub

@@ -109,7 +109,7 @@ Friend Class WinForm
             Try
                 ' Caption height plus top border. Height 200, client height 162 and border 8 give
                 ' 30.
-                Return CInt(Form.Height - Form.ClientSize.Height - BorderWidth)
+                Return Form.Height - Form.ClientSize.Height - BorderWidth
             Catch ex As Exception
                 Return 0
             End Try
@@ -231,7 +231,7 @@ Friend Class WinForm
                 Me.mwin.Activate()
                 ' The designer window is activated first; only then is its handle waited for and
                 ' the design pane looked up inside it.
-                mHandle = WpfWindow.WaitWpfDesigner(CType(mwin.DTE, Global.EnvDTE._DTE).MainWindow.HWnd.ToInt32, mcmp.Name)
+                mHandle = WpfWindow.WaitWpfDesigner(mwin.DTE.MainWindow.HWnd.ToInt32, mcmp.Name)
                 mobjWPFDesigner = WpfWindow.GetWpfDesignPane(Me.Handle)
             Else
                 mwin = mcmp.Open(EnvDTE.Constants.vsViewKindDesigner)
@@ -486,8 +486,7 @@ Friend Class WinForm
     End Property
     Public ReadOnly Property AppHandle() As IntPtr
         Get
-            Dim hWin As IntPtr = CType(Me.mwin.DTE, EnvDTE._DTE).MainWindow.HWnd
-            Return hWin
+            Return Me.mwin.DTE.MainWindow.HWnd
         End Get
     End Property
     Private Function GetHandle() As IntPtr
@@ -502,7 +501,7 @@ Friend Class WinForm
             ElseIf mctl IsNot Nothing Then
                 h = mctl.Handle
             ElseIf mobjWPFDesigner IsNot Nothing Then
-                h = WpfWindow.GetWpfDesignerWindow(CType(Me.mwin.DTE, Global.EnvDTE._DTE).MainWindow.HWnd.ToInt32, Me.Name)
+                h = WpfWindow.GetWpfDesignerWindow(Me.mwin.DTE.MainWindow.HWnd.ToInt32, Me.Name)
             Else
                 h = IntPtr.Zero
             End If

@@ -68,7 +68,7 @@ Friend Class WinFormControl
             If Not mcmp Is Nothing Then mcmp = Nothing
             If Not mwebCtl Is Nothing Then mwebCtl = Nothing
             If Not mfrm Is Nothing Then
-                CType(mfrm, IDisposable).Dispose()
+                mfrm.Dispose()
                 mfrm = Nothing
             End If
             If Not mpdc Is Nothing Then mpdc = Nothing
