@@ -5,14 +5,13 @@ Imports System.Windows.Automation
 ''' <summary>
 ''' Representa un control de Windows Form
 ''' </summary>
-''' <remarks></remarks>
+''' <remarks>
+''' Wraps one designer object (a Windows Forms control, a grid column, a web control or another
+''' object) so that name, caption, geometry and properties can be read the same way for each.
+''' </remarks>
 Friend Class WinFormControl
     Implements IDisposable
 
-    ''' <summary>
-    ''' Wraps one designer object (a Windows Forms control, a grid column, a web control or another
-    ''' object) so that name, caption, geometry and properties can be read the same way for each.
-    ''' </summary>
     Private mapp As EnvDTE.DTE = Nothing
     Private mctl As Object = Nothing
     Private mwebCtl As System.Web.UI.Control = Nothing

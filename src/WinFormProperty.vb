@@ -1,14 +1,13 @@
 ''' <summary>
 ''' Permite acceder a las propiedades de los objetos
 ''' </summary>
-''' <remarks></remarks>
+''' <remarks>
+''' Pairs an object with one of its property descriptors so the value can be read or written by
+''' name.
+''' </remarks>
 Friend Class WinFormProperty
     Implements IDisposable
 
-    ''' <summary>
-    ''' Pairs an object with one of its property descriptors so the value can be read or written by
-    ''' name.
-    ''' </summary>
     Private mobj As Object
     Private mpd As System.ComponentModel.PropertyDescriptor
 
